@@ -7,9 +7,10 @@ Imports System.IO
 ''' </summary>
 Public Class Main
     ''' <summary>
-    ''' A null class name makes FindWindow match on the window title alone.
+    ''' A null class name makes FindWindow match on the window title alone; it goes as a plain
+    ''' pointer, since Mono cannot pass a null String in a Declare's default by-reference form.
     ''' </summary>
-    Private Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Private Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
     Private Declare Function SetParent Lib "user32.dll" (ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As IntPtr
     Private Shared DBPHandle As IntPtr
     '-------------------------String Code---------------------------
