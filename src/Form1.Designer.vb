@@ -102,6 +102,8 @@ Partial Class Form1
                     Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.PropertyGrid1.Location = New System.Drawing.Point(8, 36)
         Me.PropertyGrid1.Name = "PropertyGrid1"
+        'Alphabetical, since Mono's grid drops a category that holds a property of its own name (Atmosphere, Ring).
+        Me.PropertyGrid1.PropertySort = System.Windows.Forms.PropertySort.Alphabetical
         Me.PropertyGrid1.Size = New System.Drawing.Size(234, 340)
         Me.PropertyGrid1.TabIndex = 1
         '
@@ -197,7 +199,6 @@ Partial Class Form1
         '
         'Form1
         '
-        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(800, 572)
         Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.ZoomOutButton)

@@ -27,6 +27,8 @@ Public Class Form1
             CurrentMoon = ComboBox1.SelectedIndex - 1
             PropertyGrid1.SelectedObject = CurrentPlanet.Moons(CurrentMoon)
         End If
+        ' Repaints the values even when the same object is shown again, e.g. after the engine has set them.
+        PropertyGrid1.Refresh()
     End Sub
 
     '--------------------------Camera Buttons-----------------------------
