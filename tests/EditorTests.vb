@@ -2,11 +2,18 @@
 ''' Starts the editor once, as the engine does, for every test of the class.
 ''' </summary>
 Public Class EditorFixture
-    Public ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "PlanetEditorTests" & Guid.NewGuid().ToString("N"))
+    Implements IDisposable
+    ''' <summary>Holds the working folder and the "work\Temp" entries that the editor writes beside it.</summary>
+    Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "PlanetEditorTests" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Dir As String = Path.Combine(Root, "work")
 
     Public Sub New()
         Directory.CreateDirectory(Dir)
         Main.StartMenu(Dir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Root, True)
     End Sub
 End Class
 
