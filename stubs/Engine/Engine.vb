@@ -166,6 +166,11 @@ Module Engine
         End If
     End Sub
 
+    ''' <summary>Body 0 is the planet, body n is moon n.</summary>
+    Private Function BodyTextures(ByVal body As Integer) As IEnumerable(Of Texture)
+        Return Textures.Where(Function(t) t.IsMoon = (body > 0))
+    End Function
+
     ''' <summary>Shows a step a body on the status bar: the planet, then each moon.</summary>
     Private Sub Progress(ByVal text As String, ByVal bodies As Integer)
         Editor.SetStatusText(text)
@@ -185,11 +190,12 @@ Module Engine
         lines.AddRange(PlanetFields.Select(Function(f) f.Key & "=" & f.Read().ToString()))
         lines.Add("Moons=" & moons)
         For body As Integer = 0 To moons
+            Dim prefix As String = "Moon" & body & "."
             If body > 0 Then
                 Editor.SetCurrentMoon(body - 1)
-                lines.AddRange(MoonFields.Select(Function(f) "Moon" & body & "." & f.Key & "=" & f.Read().ToString()))
+                lines.AddRange(MoonFields.Select(Function(f) prefix & f.Key & "=" & f.Read().ToString()))
             End If
-            For Each t As Texture In Textures.Where(Function(x) x.IsMoon = (body > 0))
+            For Each t As Texture In BodyTextures(body)
                 Dim source As String = Text(t.Path)
                 If source <> "" AndAlso IO.File.Exists(source) Then
                     IO.File.Copy(source, file & "." & t.TempName(body - 1), True)
@@ -240,9 +246,11 @@ Module Engine
                     f.Write(values("Moon" & body & "." & f.Key))
                 Next
             End If
-            For Each t As Texture In Textures.Where(Function(x) x.IsMoon = (body > 0) AndAlso saved.Contains(x.TempName(body - 1)))
-                IO.File.Copy(file & "." & t.TempName(body - 1), WorkDir & "\Temp\" & t.TempName(body - 1), True)
-                t.Load(1)
+            For Each t As Texture In BodyTextures(body)
+                If saved.Contains(t.TempName(body - 1)) Then
+                    IO.File.Copy(file & "." & t.TempName(body - 1), WorkDir & "\Temp\" & t.TempName(body - 1), True)
+                    t.Load(1)
+                End If
             Next
             Editor.SetStatusProgress(body + 1)
         Next
