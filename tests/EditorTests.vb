@@ -184,6 +184,7 @@ Public Class EditorTests
         Main.SetPolyCount(1920)
         Assert.Equal("Screen FPS - 60", F1.Label1.Text)
         Assert.Equal("Polygon Count - 1920", F1.Label2.Text)
+        Assert.Same(F1, StatusBar1.Parent)
         Main.SetStatusMax(500)
         Main.SetStatusProgress(300)
         Assert.Equal(300, StatusBar1.progressBar.Value)
