@@ -110,19 +110,20 @@ Module Engine
         Return Marshal.PtrToStringAnsi(New IntPtr(CLng(LastString)))
     End Function
 
-    Private Function Describe(ByVal fields() As Field) As String
-        Return String.Join(" ", fields.Select(Function(f) f.Key & "=" & f.Read().ToString()))
+    ''' <summary>Key=Value for each field, read through its getter.</summary>
+    Private Function Pairs(ByVal fields() As Field, ByVal prefix As String) As IEnumerable(Of String)
+        Return fields.Select(Function(f) prefix & f.Key & "=" & f.Read().ToString())
     End Function
 
     Private Sub Frame()
         Dim size As New Size(Editor.GetWindowWidth(), Editor.GetWindowHeight())
         ' Placed at 0,0 as well, since Mono keeps the viewport's old screen position once docked.
         If Viewport.Size <> size Then Viewport.Bounds = New Rectangle(Point.Empty, size)
-        Dim planet As String = "Planet: " & Describe(PlanetFields) & " Moons=" & Editor.GetPlanetMoonCount()
+        Dim planet As String = "Planet: " & String.Join(" ", Pairs(PlanetFields, "")) & " Moons=" & Editor.GetPlanetMoonCount()
         If planet <> LastPlanet Then Console.WriteLine(planet)
         LastPlanet = planet
         If Editor.GetPlanetMoonCount() > 0 Then
-            Dim moon As String = "Moon " & Editor.GetCurrentMoon() + 1 & ": " & Describe(MoonFields)
+            Dim moon As String = "Moon " & Editor.GetCurrentMoon() + 1 & ": " & String.Join(" ", Pairs(MoonFields, ""))
             If moon <> LastMoon Then Console.WriteLine(moon)
             LastMoon = moon
         End If
@@ -187,13 +188,12 @@ Module Engine
         Dim current As Integer = Editor.GetCurrentMoon()
         Dim lines As New List(Of String)
         Progress("Saving " & file, moons + 1)
-        lines.AddRange(PlanetFields.Select(Function(f) f.Key & "=" & f.Read().ToString()))
+        lines.AddRange(Pairs(PlanetFields, ""))
         lines.Add("Moons=" & moons)
         For body As Integer = 0 To moons
-            Dim prefix As String = "Moon" & body & "."
             If body > 0 Then
                 Editor.SetCurrentMoon(body - 1)
-                lines.AddRange(MoonFields.Select(Function(f) prefix & f.Key & "=" & f.Read().ToString()))
+                lines.AddRange(Pairs(MoonFields, "Moon" & body & "."))
             End If
             For Each t As Texture In BodyTextures(body)
                 Dim source As String = Text(t.Path)
