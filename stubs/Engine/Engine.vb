@@ -73,8 +73,8 @@ Module Engine
     ''' <summary>The engine string last handed out, passed back so that the editor frees it.</summary>
     Private LastString As UInt32
     Private LastPlanet, LastMoon As String
+    Private LastPause As String = "Orbits running"
     Private Camera() As Single = {0, 0, -500}
-    Private LastPause As Integer
 
     Sub Main(ByVal args() As String)
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
@@ -119,13 +119,9 @@ Module Engine
         Dim size As New Size(Editor.GetWindowWidth(), Editor.GetWindowHeight())
         ' Placed at 0,0 as well, since Mono keeps the viewport's old screen position once docked.
         If Viewport.Size <> size Then Viewport.Bounds = New Rectangle(Point.Empty, size)
-        Dim planet As String = "Planet: " & String.Join(" ", Pairs(PlanetFields, "")) & " Moons=" & Editor.GetPlanetMoonCount()
-        If planet <> LastPlanet Then Console.WriteLine(planet)
-        LastPlanet = planet
+        PrintChange(LastPlanet, "Planet: " & String.Join(" ", Pairs(PlanetFields, "")) & " Moons=" & Editor.GetPlanetMoonCount())
         If Editor.GetPlanetMoonCount() > 0 Then
-            Dim moon As String = "Moon " & Editor.GetCurrentMoon() + 1 & ": " & String.Join(" ", Pairs(MoonFields, ""))
-            If moon <> LastMoon Then Console.WriteLine(moon)
-            LastMoon = moon
+            PrintChange(LastMoon, "Moon " & Editor.GetCurrentMoon() + 1 & ": " & String.Join(" ", Pairs(MoonFields, "")))
         End If
         For Each t As Texture In Textures
             If t.Changed() = 1 Then
@@ -145,8 +141,7 @@ Module Engine
             Console.WriteLine("Orbits realigned")
             Editor.SetOrbitReAlign(0)
         End If
-        If Editor.GetOrbitPause() <> LastPause Then Console.WriteLine(If(Editor.GetOrbitPause() = 1, "Orbits paused", "Orbits running"))
-        LastPause = Editor.GetOrbitPause()
+        PrintChange(LastPause, If(Editor.GetOrbitPause() = 1, "Orbits paused", "Orbits running"))
         If Editor.GetNewFile() = 1 Then
             Editor.SetPlanetName("Earth")
             Editor.SetMainPlanetSize(200)
@@ -165,6 +160,12 @@ Module Engine
             Open(Text(AddressOf Editor.GetFileName))
             Editor.SetOpenFile(0)
         End If
+    End Sub
+
+    ''' <summary>Prints a line when it differs from the one that last stood in its place.</summary>
+    Private Sub PrintChange(ByRef last As String, ByVal line As String)
+        If line <> last Then Console.WriteLine(line)
+        last = line
     End Sub
 
     ''' <summary>Body 0 is the planet, body n is moon n.</summary>
