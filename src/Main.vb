@@ -18,8 +18,8 @@ Public Class Main
     'UPDATE DECLARES from CTDBCORE:
     Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal pDst As UInt32, ByVal pSrc As String, ByVal ByteLen As UInt32)
     ''' <summary>
-    ''' Passes the pointer value itself, used here to release an existing string by asking for size
-    ''' zero.
+    ''' Passes the pointer value itself where the export expects the address of a pointer, so
+    ''' DBPStrings releases strings through CreateSingleString2.
     ''' </summary>
     Declare Sub CreateSingleString Lib "DBProCore.dll" Alias "?CreateSingleString@@YAXPAKK@Z" (ByVal pOldStr As UInt32, ByVal dSize As UInt32)
     ''' <summary>
@@ -60,24 +60,27 @@ Public Class Main
         Return DBPStrings(OldStr, CurrentPlanet.MainPlanetTexture)
     End Function
     Public Shared Sub SetMainPlanetTexture(ByVal val As Integer)
-        ' The image is read from a fixed file in Temp that must exist, or Image.FromFile throws.
-        ' GDI+ keeps the file locked until the image is disposed.
+        ' The image is read from a fixed file in Temp that must exist, or File.ReadAllBytes throws.
+        ' It is read into memory so the file is not locked, and the image it replaces is disposed.
         Override = val
-        CurrentPlanet.MainPlanet.PlanetTexture = Image.FromFile(WorkingDir & "\Temp\Planet_Texture.png")
+        If CurrentPlanet.MainPlanet.PlanetTexture IsNot Nothing Then CurrentPlanet.MainPlanet.PlanetTexture.Dispose()
+        CurrentPlanet.MainPlanet.PlanetTexture = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Planet_Texture.png")))
     End Sub
     Public Shared Function GetMainPlanetBumpMap(ByVal OldStr As UInt32) As UInt32
         Return DBPStrings(OldStr, CurrentPlanet.MainPlanetBumpMap)
     End Function
     Public Shared Sub SetMainPlanetBumpMap(ByVal val As Integer)
         Override = val
-        CurrentPlanet.MainPlanet.PlanetBumpMap = Image.FromFile(WorkingDir & "\Temp\Planet_BumpMap.png")
+        If CurrentPlanet.MainPlanet.PlanetBumpMap IsNot Nothing Then CurrentPlanet.MainPlanet.PlanetBumpMap.Dispose()
+        CurrentPlanet.MainPlanet.PlanetBumpMap = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Planet_BumpMap.png")))
     End Sub
     Public Shared Function GetMainPlanetAtmosphere(ByVal OldStr As UInt32) As UInt32
         Return DBPStrings(OldStr, CurrentPlanet.MainPlanetAtmosphereTexture)
     End Function
     Public Shared Sub SetMainPlanetAtmosphere(ByVal val As Integer)
         Override = val
-        CurrentPlanet.MainPlanet.AtmosphereTexture = Image.FromFile(WorkingDir & "\Temp\Planet_Atmosphere.png")
+        If CurrentPlanet.MainPlanet.AtmosphereTexture IsNot Nothing Then CurrentPlanet.MainPlanet.AtmosphereTexture.Dispose()
+        CurrentPlanet.MainPlanet.AtmosphereTexture = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Planet_Atmosphere.png")))
     End Sub
     ''' <summary>
     ''' Booleans cross the engine boundary as 0 and 1.
@@ -104,7 +107,8 @@ Public Class Main
     End Function
     Public Shared Sub SetMainPlanetRing(ByVal val As Integer)
         Override = val
-        CurrentPlanet.MainPlanet.RingTexture = Image.FromFile(WorkingDir & "\Temp\Planet_Ring.png")
+        If CurrentPlanet.MainPlanet.RingTexture IsNot Nothing Then CurrentPlanet.MainPlanet.RingTexture.Dispose()
+        CurrentPlanet.MainPlanet.RingTexture = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Planet_Ring.png")))
     End Sub
     Public Shared Function GetMainPlanetRingOn() As Integer
         If CurrentPlanet.MainPlanet.Ring = False Then
@@ -199,7 +203,8 @@ Public Class Main
     Public Shared Sub SetMoonRing(ByVal val As Integer)
         Override = val
         ' The file name follows CurrentMoon, e.g. moon 2 reads Temp\Moon2_Ring.png.
-        CurrentPlanet.Moons(CurrentMoon).MoonRing = Image.FromFile(WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_Ring.png")
+        If CurrentPlanet.Moons(CurrentMoon).MoonRing IsNot Nothing Then CurrentPlanet.Moons(CurrentMoon).MoonRing.Dispose()
+        CurrentPlanet.Moons(CurrentMoon).MoonRing = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_Ring.png")))
     End Sub
     Public Shared Function GetMoonRingOn() As Integer
         If CurrentPlanet.Moons(CurrentMoon).MoonRingOn = False Then
@@ -226,7 +231,8 @@ Public Class Main
     End Function
     Public Shared Sub SetMoonAtmosphere(ByVal val As Integer)
         Override = val
-        CurrentPlanet.Moons(CurrentMoon).MoonAtmosphere = Image.FromFile(WorkingDir & "\Temp\Moon" & CurrentMoon & "_Atmosphere.png")
+        If CurrentPlanet.Moons(CurrentMoon).MoonAtmosphere IsNot Nothing Then CurrentPlanet.Moons(CurrentMoon).MoonAtmosphere.Dispose()
+        CurrentPlanet.Moons(CurrentMoon).MoonAtmosphere = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Moon" & CurrentMoon & "_Atmosphere.png")))
     End Sub
     Public Shared Function GetMoonAtmosphereOn() As Integer
         If CurrentPlanet.Moons(CurrentMoon).AtmosphereOn = False Then
@@ -253,7 +259,8 @@ Public Class Main
     End Function
     Public Shared Sub SetMoonTexture(ByVal val As Integer)
         Override = val
-        CurrentPlanet.Moons(CurrentMoon).MoonTexture = Image.FromFile(WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_Texture.png")
+        If CurrentPlanet.Moons(CurrentMoon).MoonTexture IsNot Nothing Then CurrentPlanet.Moons(CurrentMoon).MoonTexture.Dispose()
+        CurrentPlanet.Moons(CurrentMoon).MoonTexture = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_Texture.png")))
     End Sub
     Public Shared Function GetMoonRotationSpeed() As Single
         Return CurrentPlanet.Moons(CurrentMoon).MoonRotationSpeed
@@ -272,7 +279,8 @@ Public Class Main
     End Function
     Public Shared Sub SetMoonBumpMap(ByVal val As Integer)
         Override = val
-        CurrentPlanet.Moons(CurrentMoon).MoonBumpMap = Image.FromFile(WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_BumpMap.png")
+        If CurrentPlanet.Moons(CurrentMoon).MoonBumpMap IsNot Nothing Then CurrentPlanet.Moons(CurrentMoon).MoonBumpMap.Dispose()
+        CurrentPlanet.Moons(CurrentMoon).MoonBumpMap = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_BumpMap.png")))
     End Sub
     Public Shared Function GetMoonRadiusX() As Integer
         Return CurrentPlanet.Moons(CurrentMoon).MoonRadiusX
@@ -453,13 +461,16 @@ Public Class Main
         ' characters.
         strFuncReturnValue = strArg & vbNullChar
         Try
-            ' Releases the previous string by resizing it to zero. Any exception is swallowed so
-            ' the new string is still created, including on a first call with OldStr zero.
-            CreateSingleString(OldStr, Convert.ToUInt32(0))
+            ' Releases the previous string by resizing it to zero; ByRef passes the address of
+            ' OldStr, as the DLL expects, and a zero OldStr releases nothing. Any exception is
+            ' swallowed so the new string is still created.
+            CreateSingleString2(OldStr, Convert.ToUInt32(0))
         Catch ex
         End Try
         ' ByRef passes the address of g_uiReturnString so the DLL can write the new string pointer
-        ' into it; the size includes the terminating null.
+        ' into it; the size includes the terminating null. It is cleared first, or the DLL would
+        ' release the string last returned, which the engine still holds.
+        g_uiReturnString = 0
         CreateSingleString2(g_uiReturnString, Convert.ToUInt32(strFuncReturnValue.Length))
         ' The Declare has no Ansi or Unicode keyword, so it defaults to Ansi and the String is
         ' marshalled as single-byte text; the character length then matches the bytes copied, e.g.

@@ -1,7 +1,8 @@
 /* Stand-in for the 3D engine core's string heap (DBProCore.dll, CreateSingleString), which cannot be
  * had on Linux. Strings are handed out from one region mapped below 4 GiB, because the editor keeps
- * their addresses in 32-bit integers; the region stays mapped, so an old address stays readable. */
+ * their addresses in 32-bit integers. A released string is cleared, as a real heap reuses its memory. */
 #include <stdint.h>
+#include <string.h>
 #include <sys/mman.h>
 
 #define ARENA_SIZE (64u << 20)
@@ -31,7 +32,7 @@ static int reserve_arena(void)
 static uint32_t allocate(uint32_t size)
 {
     int i;
-    size = (size + 15u) & ~15u; /* at least 16 bytes, so a slot written into a string fits */
+    size = (size + 15u) & ~15u;
     for (i = 0; i < block_count; i++)
         if (!blocks[i].live && blocks[i].size >= size) {
             blocks[i].live = 1;
@@ -50,15 +51,15 @@ static void release(uint32_t address)
 {
     int i;
     for (i = 0; i < block_count; i++)
-        if (blocks[i].live && blocks[i].address == address)
+        if (blocks[i].live && blocks[i].address == address) {
             blocks[i].live = 0;
+            memset((void *)(uintptr_t)address, 0, blocks[i].size);
+        }
 }
 
 /* Frees the heap's string that slot holds, then gives slot a new buffer of size bytes, or 0. */
 void CreateSingleString(uint32_t *slot, uint32_t size)
 {
-    if (!slot)
-        return;
     if (*slot)
         release(*slot);
     *slot = size ? allocate(size) : 0;

@@ -73,6 +73,9 @@ Public Class EditorTests
         Main.SetPlanetName("Mars")
         address = Main.GetPlanetName(address)
         Assert.Equal("Mars", EngineString(address))
+        ' Another getter leaves the string that the engine still holds alone.
+        Main.GetMainPlanetTexture(0)
+        Assert.Equal("Mars", EngineString(address))
         Main.SetPlanetName("")
         Assert.Equal("", EngineString(Main.GetPlanetName(address)))
     End Sub
@@ -89,6 +92,10 @@ Public Class EditorTests
         pushed.Save(file, Imaging.ImageFormat.Png)
         Main.SetMainPlanetTexture(1)
         Assert.Equal(3, CurrentPlanet.MainPlanet.PlanetTexture.Width)
+        ' Pushed again, the image it replaces is released.
+        Dim first As Image = CurrentPlanet.MainPlanet.PlanetTexture
+        Main.SetMainPlanetTexture(1)
+        Assert.Throws(Of ArgumentException)(Function() first.Width)
         Assert.Equal(3, Image.FromFile(file).Width)
         Assert.Equal(0, Main.GetChangeSurface())
         Assert.Equal(0, Override)
