@@ -250,7 +250,8 @@ Module Engine
             For Each t As Texture In BodyTextures(body)
                 If saved.Contains(t.TempName(body - 1)) Then
                     IO.File.Copy(file & "." & t.TempName(body - 1), WorkDir & "\Temp\" & t.TempName(body - 1), True)
-                    t.Load(1)
+                    ' With 0 the editor records the texture's path as well, so a later Save takes it along.
+                    t.Load(0)
                 End If
             Next
             Editor.SetStatusProgress(body + 1)
