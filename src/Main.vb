@@ -456,7 +456,6 @@ Public Class Main
         'DESCRIPTION : Deletes the old pointer(Only if this string already existed once), Creates a
         'String with the contents of your Old String so that DBP can use it, Copies the contents of
         'your message into the string handle, Returns our new String Handle(DBP) so that we can return it
-        Dim ex As Exception
         ' Appends a null terminator so the engine side reads a C-style string; "Earth" becomes 6
         ' characters.
         strFuncReturnValue = strArg & vbNullChar
@@ -464,8 +463,8 @@ Public Class Main
             ' Releases the previous string by resizing it to zero; ByRef passes the address of
             ' OldStr, as the DLL expects, and a zero OldStr releases nothing. Any exception is
             ' swallowed so the new string is still created.
-            CreateSingleString2(OldStr, Convert.ToUInt32(0))
-        Catch ex
+            CreateSingleString2(OldStr, 0)
+        Catch
         End Try
         ' ByRef passes the address of g_uiReturnString so the DLL can write the new string pointer
         ' into it; the size includes the terminating null. It is cleared first, or the DLL would
