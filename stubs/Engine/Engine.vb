@@ -173,7 +173,7 @@ Module Engine
         Return Textures.Where(Function(t) t.IsMoon = (body > 0))
     End Function
 
-    ''' <summary>Shows a step a body on the status bar: the planet, then each moon.</summary>
+    ''' <summary>Readies the status bar for one step per body: the planet, then each moon.</summary>
     Private Sub Progress(ByVal text As String, ByVal bodies As Integer)
         Editor.SetStatusText(text)
         Editor.SetStatusProgress(0)
