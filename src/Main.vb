@@ -61,26 +61,22 @@ Public Class Main
     End Function
     Public Shared Sub SetMainPlanetTexture(ByVal val As Integer)
         ' The image is read from a fixed file in Temp that must exist, or File.ReadAllBytes throws.
-        ' It is read into memory so the file is not locked, and the image it replaces is disposed.
         Override = val
-        If CurrentPlanet.MainPlanet.PlanetTexture IsNot Nothing Then CurrentPlanet.MainPlanet.PlanetTexture.Dispose()
-        CurrentPlanet.MainPlanet.PlanetTexture = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Planet_Texture.png")))
+        CurrentPlanet.MainPlanet.PlanetTexture = ReplaceImage(CurrentPlanet.MainPlanet.PlanetTexture, WorkingDir & "\Temp\Planet_Texture.png")
     End Sub
     Public Shared Function GetMainPlanetBumpMap(ByVal OldStr As UInt32) As UInt32
         Return DBPStrings(OldStr, CurrentPlanet.MainPlanetBumpMap)
     End Function
     Public Shared Sub SetMainPlanetBumpMap(ByVal val As Integer)
         Override = val
-        If CurrentPlanet.MainPlanet.PlanetBumpMap IsNot Nothing Then CurrentPlanet.MainPlanet.PlanetBumpMap.Dispose()
-        CurrentPlanet.MainPlanet.PlanetBumpMap = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Planet_BumpMap.png")))
+        CurrentPlanet.MainPlanet.PlanetBumpMap = ReplaceImage(CurrentPlanet.MainPlanet.PlanetBumpMap, WorkingDir & "\Temp\Planet_BumpMap.png")
     End Sub
     Public Shared Function GetMainPlanetAtmosphere(ByVal OldStr As UInt32) As UInt32
         Return DBPStrings(OldStr, CurrentPlanet.MainPlanetAtmosphereTexture)
     End Function
     Public Shared Sub SetMainPlanetAtmosphere(ByVal val As Integer)
         Override = val
-        If CurrentPlanet.MainPlanet.AtmosphereTexture IsNot Nothing Then CurrentPlanet.MainPlanet.AtmosphereTexture.Dispose()
-        CurrentPlanet.MainPlanet.AtmosphereTexture = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Planet_Atmosphere.png")))
+        CurrentPlanet.MainPlanet.AtmosphereTexture = ReplaceImage(CurrentPlanet.MainPlanet.AtmosphereTexture, WorkingDir & "\Temp\Planet_Atmosphere.png")
     End Sub
     ''' <summary>
     ''' Booleans cross the engine boundary as 0 and 1.
@@ -107,8 +103,7 @@ Public Class Main
     End Function
     Public Shared Sub SetMainPlanetRing(ByVal val As Integer)
         Override = val
-        If CurrentPlanet.MainPlanet.RingTexture IsNot Nothing Then CurrentPlanet.MainPlanet.RingTexture.Dispose()
-        CurrentPlanet.MainPlanet.RingTexture = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Planet_Ring.png")))
+        CurrentPlanet.MainPlanet.RingTexture = ReplaceImage(CurrentPlanet.MainPlanet.RingTexture, WorkingDir & "\Temp\Planet_Ring.png")
     End Sub
     Public Shared Function GetMainPlanetRingOn() As Integer
         If CurrentPlanet.MainPlanet.Ring = False Then
@@ -203,8 +198,7 @@ Public Class Main
     Public Shared Sub SetMoonRing(ByVal val As Integer)
         Override = val
         ' The file name follows CurrentMoon, e.g. moon 2 reads Temp\Moon2_Ring.png.
-        If CurrentPlanet.Moons(CurrentMoon).MoonRing IsNot Nothing Then CurrentPlanet.Moons(CurrentMoon).MoonRing.Dispose()
-        CurrentPlanet.Moons(CurrentMoon).MoonRing = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_Ring.png")))
+        CurrentPlanet.Moons(CurrentMoon).MoonRing = ReplaceImage(CurrentPlanet.Moons(CurrentMoon).MoonRing, WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_Ring.png")
     End Sub
     Public Shared Function GetMoonRingOn() As Integer
         If CurrentPlanet.Moons(CurrentMoon).MoonRingOn = False Then
@@ -231,8 +225,7 @@ Public Class Main
     End Function
     Public Shared Sub SetMoonAtmosphere(ByVal val As Integer)
         Override = val
-        If CurrentPlanet.Moons(CurrentMoon).MoonAtmosphere IsNot Nothing Then CurrentPlanet.Moons(CurrentMoon).MoonAtmosphere.Dispose()
-        CurrentPlanet.Moons(CurrentMoon).MoonAtmosphere = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Moon" & CurrentMoon & "_Atmosphere.png")))
+        CurrentPlanet.Moons(CurrentMoon).MoonAtmosphere = ReplaceImage(CurrentPlanet.Moons(CurrentMoon).MoonAtmosphere, WorkingDir & "\Temp\Moon" & CurrentMoon & "_Atmosphere.png")
     End Sub
     Public Shared Function GetMoonAtmosphereOn() As Integer
         If CurrentPlanet.Moons(CurrentMoon).AtmosphereOn = False Then
@@ -259,8 +252,7 @@ Public Class Main
     End Function
     Public Shared Sub SetMoonTexture(ByVal val As Integer)
         Override = val
-        If CurrentPlanet.Moons(CurrentMoon).MoonTexture IsNot Nothing Then CurrentPlanet.Moons(CurrentMoon).MoonTexture.Dispose()
-        CurrentPlanet.Moons(CurrentMoon).MoonTexture = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_Texture.png")))
+        CurrentPlanet.Moons(CurrentMoon).MoonTexture = ReplaceImage(CurrentPlanet.Moons(CurrentMoon).MoonTexture, WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_Texture.png")
     End Sub
     Public Shared Function GetMoonRotationSpeed() As Single
         Return CurrentPlanet.Moons(CurrentMoon).MoonRotationSpeed
@@ -279,8 +271,7 @@ Public Class Main
     End Function
     Public Shared Sub SetMoonBumpMap(ByVal val As Integer)
         Override = val
-        If CurrentPlanet.Moons(CurrentMoon).MoonBumpMap IsNot Nothing Then CurrentPlanet.Moons(CurrentMoon).MoonBumpMap.Dispose()
-        CurrentPlanet.Moons(CurrentMoon).MoonBumpMap = Image.FromStream(New MemoryStream(File.ReadAllBytes(WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_BumpMap.png")))
+        CurrentPlanet.Moons(CurrentMoon).MoonBumpMap = ReplaceImage(CurrentPlanet.Moons(CurrentMoon).MoonBumpMap, WorkingDir & "\Temp\Moon" & CurrentMoon.ToString & "_BumpMap.png")
     End Sub
     Public Shared Function GetMoonRadiusX() As Integer
         Return CurrentPlanet.Moons(CurrentMoon).MoonRadiusX
@@ -447,6 +438,13 @@ Public Class Main
             Directory.CreateDirectory(WorkingDir & "\Temp")
         End If
     End Sub
+    ''' <summary>
+    ''' Disposes the image being replaced, then reads the file into memory so it is not kept locked.
+    ''' </summary>
+    Private Shared Function ReplaceImage(ByVal old As Image, ByVal tempFile As String) As Image
+        If old IsNot Nothing Then old.Dispose()
+        Return Image.FromStream(New MemoryStream(File.ReadAllBytes(tempFile)))
+    End Function
     Private Shared Function DBPStrings(ByVal OldStr As UInt32, ByVal strArg As String) As UInt32
         'PURPOSE : Used for Returning Strings
         'PARAMETERS : OLD STR (If it is your first time using Return String in your function, just set
